@@ -109,8 +109,8 @@ Public Class frmProgress
                 bwFileCopy.ReportProgress(1, "Copiando " & file)
                 ' The part after strSource is kept under Watchtower, so with source "C:\Lib",
                 ' "C:\Lib\A\b.dat" goes to "Watchtower\A\b.dat".
-                If Directory.Exists(strDestination & "Watchtower" & file.Substring(strSource.Length, file.LastIndexOf("\") - strSource.Length)) = False Then
-                    Directory.CreateDirectory(strDestination & "Watchtower" & file.Substring(strSource.Length, file.LastIndexOf("\") - strSource.Length))
+                If Directory.Exists(strDestination & "Watchtower" & file.Substring(strSource.Length, file.LastIndexOf(Path.DirectorySeparatorChar) - strSource.Length)) = False Then
+                    Directory.CreateDirectory(strDestination & "Watchtower" & file.Substring(strSource.Length, file.LastIndexOf(Path.DirectorySeparatorChar) - strSource.Length))
                 End If
                 System.IO.File.Copy(file, strDestination & "Watchtower" & file.Substring(strSource.Length), True)
             Next
