@@ -87,6 +87,8 @@ Public Class frmProgress
             Else
                 lblFileName.Text = "El archivo de Watchtower Library no se encontró en el lugar indicado donde está instalado Watchtower Library."
             End If
+            e.Cancel = True
+            Return
         End If
 
         Call ProcessDir(strLibraryDir)
@@ -127,7 +129,7 @@ Public Class frmProgress
 
     Private Sub bwFileCopy_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwFileCopy.RunWorkerCompleted
         ' The message shows only when neither the user closed the form nor a cancel was requested.
-        If Not blnCancel And Not bwFileCopy.CancellationPending Then
+        If Not blnCancel And Not e.Cancelled Then
             MessageBox.Show("Watchtower Library ha sido copiado a su dispositivo removible.", frmWTL2GoInstaller.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Close()
         End If
