@@ -2,11 +2,12 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs a test as a person uses the installer: on a UI thread of its own, so that the My.Forms
-''' default instances (kept per thread) are new, answering each modal window that opens meanwhile.
+''' Runs a test as a person uses the installer, on the UI thread, answering each modal window that
+''' opens meanwhile.
 ''' Also makes the folders that stand in for the library and the drive.
 ''' </summary>
 Friend Class Ui
+    Implements IDisposable
 
     ''' <summary>The texts of the message boxes shown, in order.</summary>
     Friend ReadOnly Messages As New List(Of String)
@@ -25,28 +26,45 @@ Friend Class Ui
         End Get
     End Property
 
-    Friend Sub Run(test As Action)
-        Dim failure As Runtime.ExceptionServices.ExceptionDispatchInfo = Nothing
-        Dim thread As New Threading.Thread(
-            Sub()
-                Dim timer As New Windows.Forms.Timer With {.Interval = 20}
-                AddHandler timer.Tick, AddressOf Answer
-                timer.Start()
-                Try
-                    test()
-                Catch ex As Exception
-                    failure = Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex)
-                Finally
-                    timer.Dispose()
-                    For Each window As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                        window.Dispose()
-                    Next
-                End Try
-            End Sub)
+    ''' <summary>
+    ''' The one UI thread of all the tests: Mono's Windows Forms posts the events of every
+    ''' BackgroundWorker to the first thread that used it.
+    ''' </summary>
+    Private Shared ReadOnly Work As Collections.Concurrent.BlockingCollection(Of Action) = StartUiThread()
+
+    Private Shared Function StartUiThread() As Collections.Concurrent.BlockingCollection(Of Action)
+        Dim queue As New Collections.Concurrent.BlockingCollection(Of Action)
+        Dim thread As New Threading.Thread(Sub()
+                                               For Each work As Action In queue.GetConsumingEnumerable()
+                                                   work()
+                                               Next
+                                           End Sub) With {.IsBackground = True}
         thread.SetApartmentState(Threading.ApartmentState.STA)
         thread.Start()
-        thread.Join()
-        Directory.Delete(Root, True)
+        Return queue
+    End Function
+
+    ''' <summary>Runs a test on the UI thread; its windows are closed after it, so each test gets new ones.</summary>
+    Friend Sub Run(test As Action)
+        Dim failure As Runtime.ExceptionServices.ExceptionDispatchInfo = Nothing
+        Dim finished As New Threading.ManualResetEventSlim()
+        Work.Add(Sub()
+                     Dim timer As New Windows.Forms.Timer With {.Interval = 20}
+                     AddHandler timer.Tick, AddressOf Answer
+                     timer.Start()
+                     Try
+                         test()
+                     Catch ex As Exception
+                         failure = Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex)
+                     Finally
+                         timer.Dispose()
+                         For Each window As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                             window.Dispose()
+                         Next
+                         finished.Set()
+                     End Try
+                 End Sub)
+        finished.Wait()
         If failure IsNot Nothing Then failure.Throw()
     End Sub
 
@@ -76,6 +94,10 @@ Friend Class Ui
     Private Shared Function Field(window As Form, name As String) As Object
         Return window.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(window)
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Root, True)
+    End Sub
 
     ''' <summary>Makes each file (relative to Root, "/" between folders) holding its own name.</summary>
     Friend Sub MakeFiles(ParamArray names As String())
