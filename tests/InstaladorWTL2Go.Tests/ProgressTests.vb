@@ -100,7 +100,9 @@ Public Class ProgressTests
             ui.Run(Sub()
                        ui.ShowInstaller(library, drive)
                        Ui.Installer.btnInstall.PerformClick()
-                       Using New FileStream(pipe, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite)
+                       ' Another process writes to the pipe, out of the way of Mono's own file sharing checks.
+                       Using writer As Process = Process.Start("sh", "-c "": > " & pipe & """")
+                           If Not writer.WaitForExit(5000) Then writer.Kill()
                        End Using
                        While progress.bwFileCopy.IsBusy
                            Application.DoEvents()
