@@ -128,8 +128,11 @@ Public Class frmProgress
     End Sub
 
     Private Sub bwFileCopy_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwFileCopy.RunWorkerCompleted
-        ' The message shows only when neither the user closed the form nor a cancel was requested.
-        If Not blnCancel And Not e.Cancelled Then
+        ' The message shows only when neither the user closed the form nor a cancel was requested,
+        ' and the copy raised no error; an error shows in the status strip instead.
+        If Not blnCancel And e.Error IsNot Nothing Then
+            lblFileName.Text = e.Error.Message
+        ElseIf Not blnCancel And Not e.Cancelled Then
             MessageBox.Show("Watchtower Library ha sido copiado a su dispositivo removible.", frmWTL2GoInstaller.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Close()
         End If

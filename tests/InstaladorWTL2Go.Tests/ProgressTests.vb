@@ -60,9 +60,10 @@ Public Class ProgressTests
     End Sub
 
     <Fact>
-    Public Sub ALibraryWithoutMEPSCommonShowsItsMessageInTheStatusStrip()
+    Public Sub ACopyThatCannotEndShowsWhyInTheStatusStrip()
         Using ui As New Ui()
-            ui.MakeFiles("Watchtower/Watchtower Library 2010/new.dat")
+            ' A library without MEPSCommon; a whole library, and a drive holding a file where its MEPSCommon folder goes.
+            ui.MakeFiles("Watchtower/Watchtower Library 2010/new.dat", "whole/Watchtower/MEPSCommon/common.dat", "whole/Watchtower/Watchtower Library 2010/new.dat", "blocked/Watchtower/MEPSCommon")
             Dim drive As String = Directory.CreateDirectory(Path.Combine(ui.Root, "drive")).FullName
             Dim status As String = Nothing
             ui.OnWindow = Sub(window)
@@ -75,8 +76,12 @@ Public Class ProgressTests
             ui.Run(Sub()
                        ui.ShowInstaller(Path.Combine(ui.Root, "Watchtower"), drive)
                        Ui.Installer.btnInstall.PerformClick()
+                       Assert.Equal("El archivo MEPSCommon no se encontró en lugar indicado donde está instalado Watchtower Library.", status)
+                       ui.ShowInstaller(Path.Combine(ui.Root, "whole", "Watchtower"), Path.Combine(ui.Root, "blocked"))
+                       Ui.Installer.btnInstall.PerformClick()
                    End Sub)
-            Assert.Equal("El archivo MEPSCommon no se encontró en lugar indicado donde está instalado Watchtower Library.", status)
+            ' The error names the file in the way.
+            Assert.Contains(Path.Combine(ui.Root, "blocked", "Watchtower", "MEPSCommon"), status)
             Assert.Empty(ui.Messages)
         End Using
     End Sub
