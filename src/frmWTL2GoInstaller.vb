@@ -128,9 +128,10 @@ Public Class frmWTL2GoInstaller
             btnInstall.Text = "&Instalar WTL2Go"
             ' Appends "\" only when the text has none, so "E:" becomes "E:\". Paths here are
             ' joined without a separator. Setting Text raises TextChanged and re-enters this
-            ' handler.
+            ' handler, and that call runs the drive checks below, so this one ends here.
             If Not txtRemovableDisk.Text.Trim.Contains("\") Then
                 txtRemovableDisk.Text = txtRemovableDisk.Text & "\"
+                Exit Sub
             End If
 
         End If
