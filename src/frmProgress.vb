@@ -83,9 +83,9 @@ Public Class frmProgress
         If strLibraryDir = "" Or strMepsCommonDir = "" Then
             bwFileCopy.CancelAsync()
             If strLibraryDir = "" Then
-                lblFileName.Text = "El archivo MEPSCommon no se encontró en lugar indicado donde está instalado Watchtower Library."
+                bwFileCopy.ReportProgress(0, "El archivo MEPSCommon no se encontró en lugar indicado donde está instalado Watchtower Library.")
             Else
-                lblFileName.Text = "El archivo de Watchtower Library no se encontró en el lugar indicado donde está instalado Watchtower Library."
+                bwFileCopy.ReportProgress(0, "El archivo de Watchtower Library no se encontró en el lugar indicado donde está instalado Watchtower Library.")
             End If
             e.Cancel = True
             Return
