@@ -42,6 +42,7 @@ Public Class frmProgress
                 End Using
                 objStream.Close()
             End Using
+            .Close()
         End With
         ' This counting pass copies nothing and runs before the worker starts, because the bar's
         ' Maximum stays 0 until set here.

@@ -190,6 +190,7 @@ Public Class frmWTL2GoInstaller
                                 End Using
                                 newWTLFile.Close()
                             End Using
+                            .Close()
                         End With
                         MessageBox.Show("Watchtower Library 2 Go actualizado.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -234,6 +235,7 @@ Public Class frmWTL2GoInstaller
                     End Using
                     newWTLFile.Close()
                 End Using
+                .Close()
             End With
 
             ' Process.Start returns without waiting, so the form is re-enabled right away.
