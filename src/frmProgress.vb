@@ -58,22 +58,22 @@ Public Class frmProgress
 
     Private Sub bwFileCopy_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwFileCopy.DoWork
         Dim strSubDirs() As String = System.IO.Directory.GetDirectories(strSource)
-        Dim strLibraryDir As String = ""
         Dim strMepsCommonDir As String = ""
+        Dim strLibraryDir As String = ""
         Dim intVersion As Integer = 0
 
-        ' strLibraryDir gets the folder whose name contains MEPSCommon. strMepsCommonDir gets the
+        ' strMepsCommonDir gets the folder whose name contains MEPSCommon. strLibraryDir gets the
         ' Watchtower Library folder with the highest numeric word, so "... 5" beats "... 3". A
         ' folder with no number above 0 is never chosen.
         For Each dir As String In strSubDirs
             If dir.Contains("MEPSCommon") Then
-                strLibraryDir = dir
+                strMepsCommonDir = dir
             ElseIf dir.Contains("Watchtower Library") Then
                 Dim strWordCollection() As String = dir.Split(" "c)
                 For Each strWord As String In strWordCollection
                     If (IsNumeric(strWord.Trim())) Then
                         If Convert.ToInt32(strWord.Trim()) > intVersion Then
-                            strMepsCommonDir = dir
+                            strLibraryDir = dir
                             intVersion = Convert.ToInt32(strWord.Trim())
                         End If
                     End If
@@ -81,9 +81,9 @@ Public Class frmProgress
             End If
         Next
 
-        If strLibraryDir = "" Or strMepsCommonDir = "" Then
+        If strMepsCommonDir = "" Or strLibraryDir = "" Then
             bwFileCopy.CancelAsync()
-            If strLibraryDir = "" Then
+            If strMepsCommonDir = "" Then
                 bwFileCopy.ReportProgress(0, "El archivo MEPSCommon no se encontró en lugar indicado donde está instalado Watchtower Library.")
             Else
                 bwFileCopy.ReportProgress(0, "El archivo de Watchtower Library no se encontró en el lugar indicado donde está instalado Watchtower Library.")
@@ -92,8 +92,8 @@ Public Class frmProgress
             Return
         End If
 
-        Call ProcessDir(strLibraryDir)
         Call ProcessDir(strMepsCommonDir)
+        Call ProcessDir(strLibraryDir)
     End Sub
 
     Sub ProcessDir(ByVal strDir As String, Optional ByVal blnGetCount As Boolean = False)
