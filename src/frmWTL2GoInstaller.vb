@@ -153,11 +153,11 @@ Public Class frmWTL2GoInstaller
 
             If IO.File.Exists(txtRemovableDisk.Text.Trim & "Watchtower\wtl2go.exe") Then
                 Dim MyFileVersion As String = FileVersionInfo.GetVersionInfo(txtRemovableDisk.Text.Trim & "Watchtower\wtl2go.exe").FileVersion
-                Dim arrNewVersion() As String = MyFileVersion.Split(".")
-                Dim arrOldVersion() As String = strWTL2GoVersion.Split(".")
+                Dim arrOldVersion() As String = MyFileVersion.Split(".")
+                Dim arrNewVersion() As String = strWTL2GoVersion.Split(".")
                 ' Offer the update only when the built-in version is newer than the one on the
                 ' drive.
-                If NewVersion(arrNewVersion, arrOldVersion) Then
+                If NewVersion(arrOldVersion, arrNewVersion) Then
                     Dim dgResultado = MessageBox.Show("Nueva versión de Watchtower Library 2 Go disponible.  ¿Desea actualizar el Watchtower Library 2 Go?  Esto solamente actualiza el programa ""2 Go"" y no el Watchtower Library.", Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                     If dgResultado = Windows.Forms.DialogResult.Yes Then
 
