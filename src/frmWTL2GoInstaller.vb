@@ -138,7 +138,7 @@ Public Class frmWTL2GoInstaller
 
         ' Drive-specific checks run only when the drive box changed.
         If CType(sender, TextBox).Name = "txtRemovableDisk" Then
-            ' LaunchUTF3.exe at the drive root marks a U3 drive. The taller form makes room for
+            ' LaunchU3.exe at the drive root marks a U3 drive. The taller form makes room for
             ' the U3 button.
             If IO.File.Exists(txtRemovableDisk.Text & "LaunchU3.exe") Then
                 Me.Height = 400
