@@ -26,8 +26,7 @@ Public Class frmProgress
         If Directory.Exists(strDestination & "Watchtower") = False Then
             Directory.CreateDirectory(strDestination & "Watchtower")
         End If
-        Dim a As Assembly = Assembly.GetExecutingAssembly
-        With a.GetManifestResourceStream("Instalador_WTL2Go.wtl2go.exe")
+        With Assembly.GetExecutingAssembly.GetManifestResourceStream("Instalador_WTL2Go.wtl2go.exe")
             Dim objIn(CInt(.Length - 1)) As Byte
             Dim intReadByte As Integer
             ' The first Read fills up to 20 bytes, and the count it returns is where the

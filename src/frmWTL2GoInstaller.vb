@@ -19,7 +19,7 @@ Public Class frmWTL2GoInstaller
             txtWTLDir.Text = txtWTLDir.Text & "\Watchtower"
         End If
 
-        lblVersion.Text = "v. " & Application.ProductVersion.ToString
+        lblVersion.Text = "v. " & Application.ProductVersion
     End Sub
 
     Private Sub btnInstall_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnInstall.Click
@@ -212,7 +212,6 @@ Public Class frmWTL2GoInstaller
             Dim oAssem As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
 
             Dim oStrm As System.IO.Stream = oAssem.GetManifestResourceStream("Instalador_WTL2Go.U3WTL2GO.exe")
-            Dim strWTLDirectory As String = txtWTLDir.Text
             Dim strRemovable As String = txtRemovableDisk.Text
             ' Remove any earlier copy before writing the embedded one.
             If IO.File.Exists(strRemovable & "Watchtower\U3WTL2GO.exe") Then
