@@ -121,9 +121,9 @@ Friend Class Ui
     ''' resource holds as UTF-16 text.
     ''' </summary>
     Friend Shared Function Wtl2GoOfVersion(version As String) As Byte()
-        Dim bytes As Text.Encoding = Text.Encoding.GetEncoding(28591)
-        Dim utf16 As Func(Of String, String) = Function(value) bytes.GetString(Text.Encoding.Unicode.GetBytes(value))
-        Return bytes.GetBytes(bytes.GetString(Embedded("wtl2go.exe")).Replace(utf16("2.0.5.0"), utf16(version)))
+        Dim latin1 As Text.Encoding = Text.Encoding.GetEncoding(28591)
+        Dim utf16 As Func(Of String, String) = Function(value) latin1.GetString(Text.Encoding.Unicode.GetBytes(value))
+        Return latin1.GetBytes(latin1.GetString(Embedded("wtl2go.exe")).Replace(utf16("2.0.5.0"), utf16(version)))
     End Function
 
 End Class
